@@ -1,0 +1,94 @@
+namespace LTMMLib
+{
+    using System;
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Repeats every earlier member in the same order and appends the two estimate methods last, so
+    /// existing slots do not move.
+    /// </summary>
+    [ComImport()]
+    [Guid("00150B98-B1BA-11CE-ABC6-F5B2E79D9E3F")]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
+    public interface IltmmConvertCtrl8 : IltmmConvertCtrl7
+    {
+        
+        #region Methods
+        
+        [DispId(5)]
+        bool HasDialog(
+            [In()] int Dialog);
+        
+        [DispId(6)]
+        void ShowDialog(
+            [In()] int Dialog, 
+            [In()] int hWnd);
+        
+        [DispId(7)]
+        void StartConvert();
+        
+        [DispId(10)]
+        void StopConvert();
+        
+        [DispId(24)]
+        void ResetSource();
+        
+        [DispId(25)]
+        void ResetTarget();
+        
+        [DispId(27)]
+        [return: MarshalAs(UnmanagedType.IUnknown)]
+        object GetSubObject(
+            [In()] int ObjType);
+        
+        [DispId(28)]
+        void EditGraph();
+        
+        [DispId(42)]
+        [return: MarshalAs(UnmanagedType.IDispatch)]
+        object GetSubObjectDispatch(
+            [In()] int ObjType);
+        
+        /// <summary>
+        /// TargetStream is passed as a raw IUnknown, so the object must expose the stream interface
+        /// the control queries for.
+        /// </summary>
+        [DispId(50)]
+        void SaveSettingsToStream(
+            [In()] [MarshalAs(UnmanagedType.IUnknown)] object TargetStream, 
+            [In()] int Flags);
+        
+        [DispId(51)]
+        void SaveSettingsToFile(
+            [In()] [MarshalAs(UnmanagedType.BStr)] string TargetFile, 
+            [In()] int Flags);
+        
+        [DispId(52)]
+        void LoadSettingsFromStream(
+            [In()] [MarshalAs(UnmanagedType.IUnknown)] object sourcestream, 
+            [In()] int Flags);
+        
+        [DispId(53)]
+        void LoadSettingsFromFile(
+            [In()] [MarshalAs(UnmanagedType.BStr)] string sourcefile, 
+            [In()] int Flags);
+        
+        [DispId(54)]
+        bool CanSaveObjectSettings(
+            [In()] int Flags);
+        
+        /// <summary>
+        /// Duration is a double; the result is a double too, so large sizes do not overflow an int.
+        /// </summary>
+        [DispId(58)]
+        double EstimateOutputSize(
+            [In()] double Duration);
+        
+        /// <summary>
+        /// Returns an int, unlike EstimateOutputSize, so the rate is a whole number.
+        /// </summary>
+        [DispId(59)]
+        int EstimateOutputBitRate();
+        #endregion
+    }
+}
