@@ -98,23 +98,23 @@ Public Class NSql
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As Integer, ByVal SqlType As NumSqlType) As Boolean
-        _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+        _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As Long, ByVal SqlType As NumSqlType) As Boolean
-        _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+        _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As Single, ByVal SqlType As NumSqlType) As Boolean
-        _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+        _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As Decimal, ByVal SqlType As NumSqlType) As Boolean
-        _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+        _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As Double, ByVal SqlType As NumSqlType) As Boolean
-        _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+        _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
         Return True
     End Function
     Public Function AddParm(ByVal ParamString As String, ByVal Value As String, ByVal SqlType As StrSqlType,
@@ -124,9 +124,9 @@ Public Class NSql
             ' In Visual Basic a Nothing string compares equal to "", so Nothing is sent as an
             ' empty string and never as NULL.
             If Value = "" Then
-                _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = ""
+                _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = ""
             Else
-                _Cmd.Parameters.Add("@" & ParamString, SqlType).Value = Value
+                _Cmd.Parameters.Add("@" & ParamString, CType(SqlType, SqlDbType)).Value = Value
             End If
         Else
             If Value = "" Then
