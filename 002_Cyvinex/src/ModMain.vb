@@ -166,13 +166,13 @@ Module ModMain
                 If NGetSqlObject.SetDate(iRow("STIME")) = Nothing Then
                     Ini.SetIniString("PLAQUE", "S_TIME", "00:00")
                 Else
-                    ' "hh" is the 12-hour clock, so 14:30 is written as "02:30".
-                    Ini.SetIniString("PLAQUE", "S_TIME", Format(NGetSqlObject.SetDate(iRow("STIME")), "hh:mm"))
+                    ' "HH" is the 24-hour clock, so 14:30 is written as "14:30".
+                    Ini.SetIniString("PLAQUE", "S_TIME", Format(NGetSqlObject.SetDate(iRow("STIME")), "HH:mm"))
                 End If
                 If NGetSqlObject.SetDate(iRow("ETIME")) = Nothing Then
                     Ini.SetIniString("PLAQUE", "E_TIME", "00:00")
                 Else
-                    Ini.SetIniString("PLAQUE", "E_TIME", Format(NGetSqlObject.SetDate(iRow("ETIME")), "hh:mm"))
+                    Ini.SetIniString("PLAQUE", "E_TIME", Format(NGetSqlObject.SetDate(iRow("ETIME")), "HH:mm"))
                 End If
                 ' The hygienist name comes from PERSON and the doctor name from TANTO_ISHI. Both
                 ' are looked up by KANRI_ID in IIN.mdb.
