@@ -131,7 +131,7 @@ Public Class NStr
             Do While (LenMbcs(Mid(StrData, 1, cnt)) <= cSize)
                 cnt = cnt + 1
             Loop
-            cnt = cnt - 2 'バイト数が違っていてもやり直し！
+            cnt = cnt - 1 '指定バイト数を超えた1文字を除く
             Return Mid(StrData, 1, cnt)
         Else
             Return StrData
@@ -195,7 +195,7 @@ Public Class NStr
                 StrBuf = StrBuf & buf & vbCrLf
             End If
         Next
-        Return Mid(StrBuf, 1, StrBuf.Length - 1)
+        Return Mid(StrBuf, 1, StrBuf.Length - 2)
     End Function
 
 
@@ -213,6 +213,6 @@ Public Class NStr
             InstrCount = InStr(InstrCount + 1, Str, vbCrLf, CompareMethod.Text)
             If InstrCount <= 0 Then Return Str
         Next
-        Return Mid(Str, 1, InstrCount)
+        Return Mid(Str, 1, Math.Max(InstrCount - 1, 0))
     End Function
 End Class
