@@ -22,7 +22,7 @@ Module ModMain
         ' Keep polling until no process named "tatsujin" is running, because the files copied
         ' below cannot be replaced while the application still has them open.
         Do While 1
-            colPs = Process.GetProcesses
+            colPs = Process.GetProcessesByName("tatsujin")
             ' Reset on every pass, so a process seen on an earlier pass does not keep the loop
             ' going.
             gwResult = True

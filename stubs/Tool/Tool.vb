@@ -11,7 +11,22 @@ Module Tool
         For Each Arg As String In CmdArgs
             Line = Line & vbTab & Arg
         Next
-        IO.File.AppendAllText(IO.Path.Combine(IO.Path.GetDirectoryName(Self), "tool.log"), Line & vbLf)
+        ' Copies started at once (005 starts Regsvr32.exe without waiting) take turns: each appends
+        ' while it holds a lock on tool.log, so no line is lost or overwritten.
+        Dim Bytes() As Byte = New Text.UTF8Encoding(False).GetBytes(Line & vbLf)
+        Using Log As New IO.FileStream(IO.Path.Combine(IO.Path.GetDirectoryName(Self), "tool.log"), IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.ReadWrite)
+            Do
+                Try
+                    Log.Lock(0, Long.MaxValue)
+                    Exit Do
+                Catch ex As IO.IOException
+                    Threading.Thread.Sleep(10)
+                End Try
+            Loop
+            Log.Seek(0, IO.SeekOrigin.End)
+            Log.Write(Bytes, 0, Bytes.Length)
+            Log.Flush()
+        End Using
     End Sub
 
 End Module
