@@ -11,9 +11,6 @@
 ' - Win32_Processor: one instance per physical id of /proc/cpuinfo, Name its "model name".
 ' Queries are "SELECT ... FROM <class> [WHERE <property> = '<value>']"; a class path may carry a
 ' namespace before ":". A property the class lacks throws, as WMI's "Not found" does.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Namespace Global.System.Management
 

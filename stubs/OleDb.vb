@@ -2,8 +2,6 @@
 ' NOleDb calls, working over SQLite through Mono's Mono.Data.Sqlite. "data source=" in the
 ' connection string names the database file, which must exist; other keys are ignored. A Jet
 ' date literal #yyyy/MM/dd# becomes the text 'yyyy-MM-dd HH:mm:ss' that dates are stored as.
-Imports Mono.Data.Sqlite
-Imports System.Text.RegularExpressions
 
 Namespace Global.System.Data.OleDb
 

@@ -6,8 +6,6 @@
 ' - Parameters bind by name (@name in the SQL text).
 ' - A stored procedure is the SQL text in the database's table PROCEDURES(NAME, BODY), run with the
 '   command's parameters; its return value is the first column of its result (0 without a row).
-Imports System.IO
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.SqlClient
 

@@ -1,10 +1,5 @@
-// IStream in the other files is the COM stream interface of the framework.
-global using IStream = System.Runtime.InteropServices.ComTypes.IStream;
-
 namespace LTMMLib
 {
-    using System.Runtime.InteropServices;
-
     // Types the other files name but do not declare. A coclass interface takes the Guid of its
     // default interface where a file gives it. Where no file gives a GUID, the type is declared
     // without ComImport, so it carries no GUID at all.

@@ -1,10 +1,5 @@
 namespace LTMMLib.Tests
 {
-    using System;
-    using System.Linq;
-    using System.Runtime.InteropServices;
-    using Xunit;
-
     public class ConvertCtrlChainTests
     {
         /// <summary>

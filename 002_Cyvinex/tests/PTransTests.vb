@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' 002 started with mono as a user starts it (`Cyvinex.exe <chart> <date> <plaque> <pocket>`): it
 ' writes one patient's plaque and pocket results for one date to PTrans.ini in the PLUS3 folder.
 Public Class PTransTests

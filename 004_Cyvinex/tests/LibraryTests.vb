@@ -1,10 +1,3 @@
-Imports System.Diagnostics
-Imports System.IO
-Imports System.Text.RegularExpressions
-Imports System.Windows.Forms
-Imports System.Xml
-Imports Xunit
-
 ' 004 のクラスのテスト。期待値はテスト側で求める (/proc、stat、手計算)
 Public Class LibraryTests
     Implements IDisposable

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' 005 (Regedll.exe) started with mono as a user starts it. The working folder stands for the
 ' System folder (GetFolderPath(System) and (CommonProgramFiles) are "" under Mono), and holds the
 ' Regsvr32.exe stand-in; windir holds Microsoft.NET\Framework\v2.0.50727\ngen.exe.

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Text
-
 ' One run of a built program (005 or 006) with mono, as a user starts it, in folders of its own
 ' under Root and with its own Mono registry (Root/registry). Shared by the tests of 005 and 006.
 Public Class Run

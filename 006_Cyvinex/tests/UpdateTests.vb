@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' 006 (the updater) started with mono as a user starts it. The NDF folder holds SYS\T, SYS\C and
 ' SYS\S; their files go over read-only ones in the PLUS4 install folder, the common folder and the
 ' working folder (the System folder under Mono). SYS\S brings the Regsvr32.exe stand-in and one

@@ -1,8 +1,3 @@
-Imports System.Drawing
-Imports System.IO
-Imports System.Windows.Forms
-Imports Cyvinex
-
 ' 007 のクラスの使い方: 引数のファイルとキーから、出力を <ファイル>_out と <ファイル>_copy に作る
 Module Program
 

@@ -1,10 +1,3 @@
-Imports System.Diagnostics
-Imports System.Drawing
-Imports System.IO
-Imports System.Windows.Forms
-Imports Cyvinex
-Imports Xunit
-
 ' 007 のクラスのテスト。各テストは自分の一時フォルダを使う
 Public Class LibraryTests
     Implements IDisposable

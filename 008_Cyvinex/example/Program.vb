@@ -1,5 +1,3 @@
-Imports Cyvinex
-
 ' 008 の NSql と SqlBuilder の使い方: 引数のサーバーとデータベースに表を作り、書いて読み戻す
 Module Program
 

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports Cyvinex
-Imports Xunit
-
 ' 008 の NSql と SqlBuilder のテスト。各テストは自分のサーバーフォルダを使う
 Public Class SqlTests
     Implements IDisposable

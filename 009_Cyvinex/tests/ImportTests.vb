@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' 009 started with mono as a user starts it: `Cyvinex.exe -I` adds or updates the patient of
 ' C:\PTTemp.ini (./C:/PTTemp.ini under MONO_IOMAP=all) in Kanjya.mdb and reports RETURN/EXITCODE
 ' there; without -I it hands its arguments on to Kanjya2.exe in the Common folder.

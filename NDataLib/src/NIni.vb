@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Text
-
 ''' <summary>
 ''' INI file in Shift_JIS (code page 932), as written by Japanese Windows. The file is read once
 ''' by the constructor; every SetIniString writes the whole file through at once. Sections and

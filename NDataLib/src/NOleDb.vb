@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' OLE DB (Jet .mdb) twin of NSql: connects in the constructor and never throws, so check Status
 ''' after construction. Each call runs one SQL text on the open connection.

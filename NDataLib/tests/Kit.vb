@@ -1,6 +1,3 @@
-Imports System.IO
-Imports Mono.Data.Sqlite
-
 ' Shared by the tests of NDataLib, 002 and 009: temp folders, databases made from db/*.sql,
 ' rows inserted with parameters, Mono registry values and programs started with mono.
 Friend Module Kit

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports NDataLib
-
 ' NIni and NOleDb rules that the runs of 002 and 009 do not reach.
 Public Class NDataLibTests
 
