@@ -41,26 +41,35 @@ Public Class RegistTests
         End Try
     End Sub
 
+    ' Starts both asynchronous calls and waits for their Completed events.
+    Private Shared Sub CallBothAsync(ByVal Client As Regist, ByRef Hello As HellowWorldCompletedEventArgs, ByRef Reg As Tatsujin4RegistCompletedEventArgs)
+        Dim H As HellowWorldCompletedEventArgs = Nothing
+        Dim R As Tatsujin4RegistCompletedEventArgs = Nothing
+        Dim Done As New Threading.CountdownEvent(2)
+        AddHandler Client.HellowWorldCompleted, Sub(s, e)
+                                                     H = e
+                                                     Done.Signal()
+                                                 End Sub
+        AddHandler Client.Tatsujin4RegistCompleted, Sub(s, e)
+                                                        R = e
+                                                        Done.Signal()
+                                                    End Sub
+        Client.HellowWorldAsync("h")
+        Client.Tatsujin4RegistAsync("Iin", "100-0001", "J1", "J2", "J3", "Tel", "Fax", "Pid", "Tid", "PC", "Mem", "CPU", "UPID", "r")
+        Assert.True(Done.Wait(30000))
+        Hello = H
+        Reg = R
+    End Sub
+
     <Fact>
     Public Sub AsynchronousCallsRaiseTheirCompletedEvents()
         Dim Server As Process = Nothing
         Dim Client As New Regist()
         Dim Hello As HellowWorldCompletedEventArgs = Nothing
         Dim Reg As Tatsujin4RegistCompletedEventArgs = Nothing
-        Dim Done As New Threading.CountdownEvent(2)
-        AddHandler Client.HellowWorldCompleted, Sub(s, e)
-                                                     Hello = e
-                                                     Done.Signal()
-                                                 End Sub
-        AddHandler Client.Tatsujin4RegistCompleted, Sub(s, e)
-                                                        Reg = e
-                                                        Done.Signal()
-                                                    End Sub
         Try
             Client.Url = StartStandIn(Server)
-            Client.HellowWorldAsync("h")
-            Client.Tatsujin4RegistAsync("Iin", "100-0001", "J1", "J2", "J3", "Tel", "Fax", "Pid", "Tid", "PC", "Mem", "CPU", "UPID", "r")
-            Assert.True(Done.Wait(30000))
+            CallBothAsync(Client, Hello, Reg)
         Finally
             If Server IsNot Nothing Then Server.Kill()
         End Try
@@ -75,19 +84,8 @@ Public Class RegistTests
         Dim Client As New Regist()
         Dim Hello As HellowWorldCompletedEventArgs = Nothing
         Dim Reg As Tatsujin4RegistCompletedEventArgs = Nothing
-        Dim Done As New Threading.CountdownEvent(2)
-        AddHandler Client.HellowWorldCompleted, Sub(s, e)
-                                                     Hello = e
-                                                     Done.Signal()
-                                                 End Sub
-        AddHandler Client.Tatsujin4RegistCompleted, Sub(s, e)
-                                                        Reg = e
-                                                        Done.Signal()
-                                                    End Sub
         Client.Url = "http://localhost:" & FreePort() & Path
-        Client.HellowWorldAsync("h")
-        Client.Tatsujin4RegistAsync("Iin", "100-0001", "J1", "J2", "J3", "Tel", "Fax", "Pid", "Tid", "PC", "Mem", "CPU", "UPID", "r")
-        Assert.True(Done.Wait(30000))
+        CallBothAsync(Client, Hello, Reg)
         Assert.IsType(Of Net.WebException)(Hello.Error)
         Assert.IsType(Of Net.WebException)(Reg.Error)
         Assert.Throws(Of Reflection.TargetInvocationException)(Function() Hello.Result)
