@@ -502,6 +502,9 @@ Module ModMain
                                 Throw New Exception
                             End If
                         End If
+                        If Not Ini.SetIniString("POCKET", "4D", NGetSqlObject.SetString(iRow("DOYO"))) Then
+                            Throw New Exception
+                        End If
                         For ii = 1 To 6
                             If Not Ini.SetIniString("POCKET", "6P" & ii, NGetSqlObject.SetString(iRow("POCKET" & ii))) Then
                                 Throw New Exception

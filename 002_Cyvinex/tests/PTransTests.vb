@@ -81,6 +81,7 @@ Public Class PTransTests
         Dim Text As String = File.ReadAllText(Ini, Sjis)
         Assert.Contains("DH_NAME=佐藤" & vbCrLf & "DR_NAME=鈴木", Text)
         Assert.Equal(CStr(PMode), Kit.Ini(Ini, "POCKET", "SOKUTEIHO"))
+        Assert.Equal("2", Kit.Ini(Ini, "POCKET", "4D"))
         Assert.Equal("2", Kit.Ini(Ini, "POCKET", "6D"))
         For Each Item As String In Pocket.Split(" "c)
             Assert.Equal(Item & " " & V(Item.Split("="c)(1)), Item & " " & Kit.Ini(Ini, "POCKET", Item.Split("="c)(0)))
