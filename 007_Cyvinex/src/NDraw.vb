@@ -23,7 +23,9 @@ Public Class NDraw
         path.AddArc(New System.Drawing.Rectangle(Left, Bottom - HeightEllipse, WidthEllipse, HeightEllipse), 90, 90)
         path.CloseFigure()
         'GraphicsPathからRegionを作成する
-        Return New Region(path)
+        Dim rgn As New Region(path)
+        path.Dispose()
+        Return rgn
     End Function
 
     ''' <summary>

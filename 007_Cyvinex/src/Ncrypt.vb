@@ -79,6 +79,8 @@ Public Class Ncrypt
                              ByVal OutputFileName As String, _
                          ByVal key As String) As Boolean
 
+        Dim inFs As FileStream = Nothing
+        Dim outFs As FileStream = Nothing
         Try
 
             Dim fdata As Byte()
@@ -94,7 +96,7 @@ Public Class Ncrypt
             des.IV = ResizeBytesArray(bkey, des.IV.Length)
 
             '暗号化されたデータが書き込まれたストリーム
-            Dim inFs As New FileStream(CryptoFileName, FileMode.Open, FileAccess.Read)
+            inFs = New FileStream(CryptoFileName, FileMode.Open, FileAccess.Read)
 
             '複号化する時は暗号化した時の方法を使用しないとエラーになる
             Dim encStream As ICryptoTransform = des.CreateDecryptor()
@@ -103,7 +105,7 @@ Public Class Ncrypt
             Dim inStream As New CryptoStream(inFs, encStream, CryptoStreamMode.Read)
 
             '複号化する
-            Dim outFs As New FileStream(OutputFileName, FileMode.Create, FileAccess.Write)
+            outFs = New FileStream(OutputFileName, FileMode.Create, FileAccess.Write)
             Dim reader As New StreamReader(inStream)
             fdata = New Byte(255) {}
             Dim readSize As Integer
@@ -123,6 +125,14 @@ Public Class Ncrypt
 
         Catch ex As Exception
 
+            '鍵違い等で失敗した場合はファイルを閉じ、途中まで書いた出力を削除する
+            If Not outFs Is Nothing Then
+                outFs.Close()
+                System.IO.File.Delete(OutputFileName)
+            End If
+            If Not inFs Is Nothing Then
+                inFs.Close()
+            End If
             Return False
 
         End Try
