@@ -533,14 +533,24 @@ Module ModMain
                     Throw New Exception
                 End If
             Else
-                ' Only RETURN and SUCCESS are written here. The other POCKET keys keep whatever an
-                ' earlier run left in the file.
+                ' As in the plaque section, every POCKET key is overwritten with an empty value, so
+                ' values from an earlier run do not remain in the file.
                 If Not Ini.SetIniString("RETURN", "POCKET", "0") Then
                     Throw New Exception
                 End If
                 If Not Ini.SetIniString("POCKET", "SUCCESS", "0") Then
                     Throw New Exception
                 End If
+                Dim Keys As New List(Of String) From {"SHISHIKI", "SOKUTEIHO", "1P", "1S", "1H", "1D", "4D", "6D", "DH_NAME"}
+                For ii = 1 To 6
+                    If ii <= 4 Then Keys.AddRange({"4P" & ii, "4S" & ii, "4H" & ii})
+                    Keys.AddRange({"6P" & ii, "6S" & ii, "6H" & ii})
+                Next
+                For Each Key As String In Keys
+                    If Not Ini.SetIniString("POCKET", Key, "") Then
+                        Throw New Exception
+                    End If
+                Next
             End If
 
             iRow = Nothing

@@ -89,7 +89,7 @@ Public Class PTransTests
     End Sub
 
     <Fact>
-    Public Sub WithoutRowsThePlaqueKeysAreBlanked()
+    Public Sub WithoutRowsThePlaqueAndPocketKeysAreBlanked()
         Dim d As String = Setup(6, 1)
         Dim Ini As String = Path.Combine(d, "p3", "PTrans.ini")
         File.WriteAllText(Ini, "[PLAQUE]" & vbCrLf & "P1=old" & vbCrLf & "DR_NAME=old" & vbCrLf & "[POCKET]" & vbCrLf & "1P=old" & vbCrLf)
@@ -100,7 +100,7 @@ Public Class PTransTests
         Assert.Equal("", Kit.Ini(Ini, "PLAQUE", "P1"))
         Assert.Equal("", Kit.Ini(Ini, "PLAQUE", "DR_NAME"))
         Assert.Equal("0", Kit.Ini(Ini, "RETURN", "POCKET"))
-        Assert.Equal("old", Kit.Ini(Ini, "POCKET", "1P"))
+        Assert.Equal("", Kit.Ini(Ini, "POCKET", "1P"))
     End Sub
 
     <Theory>
