@@ -90,6 +90,7 @@ Public Class NSys
             ' DpiX is a Single, converted here to Long: 96 at 100% scaling, 120 at 125%. The
             ' value is 0 if anything fails.
             Dim sz As Long = g.DpiX
+            g.Dispose()
             g = Nothing
             f.Close()
             f = Nothing

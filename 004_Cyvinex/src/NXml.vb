@@ -57,7 +57,9 @@ Public Class NXml
         ' was.
         If NFil.FileExt(_FilePath) Then
             Try
-                document.Load(_FilePath)
+                Dim loaded As XmlDocument = New XmlDocument()
+                loaded.Load(_FilePath)
+                document = loaded
                 Return True
             Catch ex As Exception
                 Return False
@@ -108,9 +110,9 @@ Public Class NXml
             Dim nodes As XmlNodeList = document.SelectNodes(XPath)
             Dim tgStr As String
             If nodes.Count <> 0 Then
-                ' Only the first match is read. Line breaks and tabs are removed and the ends
-                ' trimmed, so "\r\n\t 10 \r\n" gives "10".
-                tgStr = Trim(Replace(Replace(nodes(0).InnerText, vbCrLf, ""), vbTab, ""))
+                ' Only the first match is read. Line breaks (CR LF, or the bare LF a loaded file
+                ' may give) and tabs are removed and the ends trimmed, so "\r\n\t 10 \r\n" gives "10".
+                tgStr = Trim(Replace(Replace(Replace(nodes(0).InnerText, vbCrLf, ""), vbLf, ""), vbTab, ""))
             Else
                 tgStr = DefValue
             End If
@@ -132,6 +134,9 @@ Public Class NXml
     Public Function SetXmlValue(ByVal XPath As String, _
                                    ByVal SetValue As String) As Boolean
 
+        ' A document without a DATA root (a file that failed to load) or a segment that is no
+        ' element name, such as one with a predicate, throws, and False is returned.
+        Try
         Dim nodes As XmlNodeList = document.SelectNodes(XPath)
         If nodes.Count = 0 Then
             Dim newNodes As XmlNodeList
@@ -167,8 +172,7 @@ Public Class NXml
                 startNode = Nothing
             End If
             newNodes = document.SelectNodes(XPath)
-            ' If the path still matches nothing, for example an XPath with predicates, the
-            ' function falls through and returns False.
+            ' If the path still matches nothing, the function falls through and returns False.
             If newNodes.Count <> 0 Then
                 newNodes(0).InnerText = SetValue
                 Return True
@@ -183,6 +187,9 @@ Public Class NXml
         End If
 
         nodes = Nothing
+        Catch ex As Exception
+            Return False
+        End Try
 
     End Function
 

@@ -152,6 +152,7 @@ Public Class LibraryTests
         Assert.True(x.SetXmlValue("/DATA/A/B", "old"))
         Assert.True(x.SetXmlValue("/DATA/A/B", "10"))
         Assert.True(x.SetXmlValue("/DATA/A/C", "x"))
+        Assert.False(x.SetXmlValue("/DATA/A/D[@n='1']", "y"))
         x.SaveXmlDocument()
 
         Dim doc As New XmlDocument
@@ -165,6 +166,10 @@ Public Class LibraryTests
         Assert.Equal("def", y.GetXmlValue("/DATA/[", "def"))
         File.WriteAllText(p, "<DATA>")
         Assert.False(y.LoadXmlDocument())
+        Assert.Equal("x", y.GetXmlValue("/DATA/A/C", "def"))
+        Assert.False(New NXml(p).SetXmlValue("/DATA/A/B", "1"))
+        File.WriteAllText(p, "<DATA>" & vbLf & "  <A>" & vbLf & vbTab & "10" & vbLf & "  </A>" & vbLf & "</DATA>")
+        Assert.Equal("10", New NXml(p).GetXmlValue("/DATA/A", "def"))
     End Sub
 
     ' フォルダ: 入れ子のコピーと書き込み確認
