@@ -165,7 +165,7 @@ Module ModMain
                 Try
                     Console.WriteLine(InsEXE(CInt(i)) & "を登録します")
                     ' Waits up to 60000 ms (60 s) for each EXE before going on.
-                    Shell(ngenEXE & " " & NFil.GetFullPath(strInstallFolder, InsEXE(CInt(i))),
+                    Shell(ngenEXE & " install """ & NFil.GetFullPath(strInstallFolder, InsEXE(CInt(i))) & """",
                         AppWinStyle.Hide, True, 60000)
                 Catch ex As Exception
                     Console.WriteLine("エラーが発生し" & InsEXE(CInt(i)) & "を登録できませんでした")
@@ -175,7 +175,7 @@ Module ModMain
             For i As Long = 0 To ComIns.Length - 1
                 Try
                     Console.WriteLine(ComIns(CInt(i)) & "を登録します")
-                    Shell(ngenEXE & " " & NFil.GetFullPath(CommonFolder, ComIns(CInt(i))),
+                    Shell(ngenEXE & " install """ & NFil.GetFullPath(CommonFolder, ComIns(CInt(i))) & """",
                         AppWinStyle.Hide, True, 60000)
                 Catch ex As Exception
                     Console.WriteLine("エラーが発生し" & ComIns(CInt(i)) & "を登録できませんでした")

@@ -18,7 +18,7 @@ Public Class RegedllTests
             Next
             Dim Ngen As String = r.Dir("win/Microsoft.NET/Framework/v2.0.50727")
             r.Copy("win/Microsoft.NET/Framework/v2.0.50727/ngen.exe")
-            Dim Ins As String = r.Dir("inst"), Com As String = r.Dir("com")
+            Dim Ins As String = r.Dir("inst dir"), Com As String = r.Dir("com")
             r.Reg(Run.SetValue("SOFTWARE\Cyvinex\PLUS3", "InstallDir", Ins) &
                   Run.SetValue("SOFTWARE\Cyvinex\Common", "CommonFolder", Com) &
                   Run.SetValue(RunKey, "CyvinexCommonSystem", "a") &
@@ -36,13 +36,14 @@ Public Class RegedllTests
                           "Regsvr32.exe" & vbTab & "/s" & vbTab & "System\Ole DB\vfpoledb.dll",
                           "Regsvr32.exe" & vbTab & "/s" & vbTab & "Time70.ocx",
                           "Regsvr32.exe" & vbTab & "/u" & vbTab & "/s" & vbTab & "ltmm15_n.dll"}, Reg)
-            ' ngen runs one after another, each waited for: the install folder's programs first.
+            ' ngen install runs one after another, each waited for: the install folder's programs
+            ' first, a path with a space as one argument.
             Dim Expected As New List(Of String)
             For Each e As String In {"Tatsujin.exe", "PlusFS.exe", "YoshidaHdd.exe"}
-                Expected.Add("ngen.exe" & vbTab & Path.Combine(Ins, e))
+                Expected.Add("ngen.exe" & vbTab & "install" & vbTab & Path.Combine(Ins, e))
             Next
             For Each e As String In {"DataUtirity.exe", "DataUtirityAuto.exe", "Reset.exe", "NDFChange.exe", "NDFMove.exe", "NDFChange.exe", "ScreenChange.exe", "Pis.exe"}
-                Expected.Add("ngen.exe" & vbTab & Path.Combine(Com, e))
+                Expected.Add("ngen.exe" & vbTab & "install" & vbTab & Path.Combine(Com, e))
             Next
             Assert.Equal(Expected, File.ReadAllLines(Path.Combine(Ngen, "tool.log")))
             Assert.Equal("Other", r.Reg("Console.WriteLine(string.Join("","", Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@""" & RunKey & """).GetValueNames()));"))
