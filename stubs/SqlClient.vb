@@ -54,27 +54,37 @@ Namespace Global.System.Data.SqlClient
         End Sub
 
         Public Function BeginTransaction() As SqlTransaction
-            Return New SqlTransaction(_Db.BeginTransaction())
+            Return New SqlTransaction(_Db)
         End Function
     End Class
 
+    ' BEGIN, COMMIT and ROLLBACK run as plain statements on the connection, so a transaction that
+    ' the database has rolled back itself (ON CONFLICT ROLLBACK, as SQL Server does for a deadlock
+    ' victim) makes Commit and Rollback throw while the next transaction still works.
     Public Class SqlTransaction
-        Friend ReadOnly Inner As SqliteTransaction
+        Private ReadOnly _Db As SqliteConnection
 
-        Friend Sub New(ByVal t As SqliteTransaction)
-            Inner = t
+        Friend Sub New(ByVal db As SqliteConnection)
+            _Db = db
+            Run("BEGIN")
+        End Sub
+
+        Private Sub Run(ByVal sql As String)
+            Using c As SqliteCommand = _Db.CreateCommand()
+                c.CommandText = sql
+                c.ExecuteNonQuery()
+            End Using
         End Sub
 
         Public Sub Commit()
-            Inner.Commit()
+            Run("COMMIT")
         End Sub
 
         Public Sub Rollback()
-            Inner.Rollback()
+            Run("ROLLBACK")
         End Sub
 
         Public Sub Dispose()
-            Inner.Dispose()
         End Sub
     End Class
 
@@ -136,7 +146,6 @@ Namespace Global.System.Data.SqlClient
         ' every parameter but the return value.
         Friend Function Make() As SqliteCommand
             Dim c As SqliteCommand = Connection.Db.CreateCommand()
-            If Transaction IsNot Nothing Then c.Transaction = Transaction.Inner
             c.CommandText = CommandText
             If CommandType = CommandType.StoredProcedure Then
                 c.CommandText = "SELECT BODY FROM PROCEDURES WHERE NAME = @name"

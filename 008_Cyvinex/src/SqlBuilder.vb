@@ -79,6 +79,9 @@ Public Class SqlBuilder
     Public Function RunUpdate() As Boolean
         Dim strB As New StringBuilder
 
+        ' The separators start again from SET and WHERE, so the builder can run again.
+        UpdateSetString = " SET "
+        WhereString = " WHERE "
         strB.Append(" UPDATE ")
         strB.Append(TableName)
         strB.Append(" ")
@@ -89,8 +92,8 @@ Public Class SqlBuilder
             UpdateSetString = " , "
             strB.Append(Item(n).Column)
             strB.Append("=@")
-            ' The parameter name is the column name, so a column that is both set and filtered
-            ' appears as the same @name twice.
+            ' The parameter name is the column name; a filter's is W_ and the column name, so a
+            ' column that is both set and filtered gets two parameters.
             strB.Append(Item(n).Column)
         Next
 
@@ -98,7 +101,7 @@ Public Class SqlBuilder
             strB.Append(WhereString)
             WhereString = " AND "
             strB.Append(WhereItem(n).Column)
-            strB.Append("=@")
+            strB.Append("=@W_")
             strB.Append(WhereItem(n).Column)
         Next
 
@@ -144,30 +147,30 @@ Public Class SqlBuilder
             For n As Integer = 0 To _WhereCount
                 Select Case WhereItem(n).Type
                     Case SqlDbType.VarChar
-                        _Cn.AddParm(WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlVarChar, WhereItem(n).Size)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlVarChar, WhereItem(n).Size)
                     Case SqlDbType.Char
-                        _Cn.AddParm(WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlChar, WhereItem(n).Size)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlChar, WhereItem(n).Size)
                     Case SqlDbType.Text
-                        _Cn.AddParm(WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlText, 0)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlText, 0)
                     Case SqlDbType.NVarChar
-                        _Cn.AddParm(WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlNVarChar, WhereItem(n).Size)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlNVarChar, WhereItem(n).Size)
                     Case SqlDbType.NText
-                        _Cn.AddParm(WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlNText, 0)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CStr(WhereItem(n).Value), NSql.StrSqlType.SqlNText, 0)
 
                     Case SqlDbType.Int
-                        _Cn.AddParm(WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlInt)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlInt)
                     Case SqlDbType.TinyInt
-                        _Cn.AddParm(WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlTinyInt)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlTinyInt)
                     Case SqlDbType.Bit
-                        _Cn.AddParm(WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlBit)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CInt(WhereItem(n).Value), NSql.NumSqlType.SqlBit)
                     Case SqlDbType.Decimal
-                        _Cn.AddParm(WhereItem(n).Column, CDec(WhereItem(n).Value), NSql.NumSqlType.SqlDecimal)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CDec(WhereItem(n).Value), NSql.NumSqlType.SqlDecimal)
                     Case SqlDbType.Money
-                        _Cn.AddParm(WhereItem(n).Column, CDec(WhereItem(n).Value), NSql.NumSqlType.SqlMoney)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CDec(WhereItem(n).Value), NSql.NumSqlType.SqlMoney)
                     Case SqlDbType.Float
-                        _Cn.AddParm(WhereItem(n).Column, CDbl(WhereItem(n).Value), NSql.NumSqlType.SqlFloat)
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CDbl(WhereItem(n).Value), NSql.NumSqlType.SqlFloat)
                     Case SqlDbType.DateTime
-                        _Cn.AddParm(WhereItem(n).Column, CDate(WhereItem(n).Value))
+                        _Cn.AddParm("W_" & WhereItem(n).Column, CDate(WhereItem(n).Value))
                 End Select
             Next
 

@@ -265,9 +265,13 @@ Public Class NSql
         Catch ex As Exception
             ' A failed statement rolls back and drops the whole open transaction. Later statements
             ' then run outside any transaction, and a following CommitTrans or RollbackTrans
-            ' returns False. The GetData methods do not roll back.
+            ' returns False. The GetData methods do not roll back. Where the server has already
+            ' rolled it back (a deadlock victim, for example), Rollback throws and is ignored.
             If Not _Trans Is Nothing Then
-                _Trans.Rollback()
+                Try
+                    _Trans.Rollback()
+                Catch ex2 As Exception
+                End Try
                 _Trans.Dispose()
                 _Trans = Nothing
             End If
@@ -296,7 +300,10 @@ Public Class NSql
 
         Catch ex As Exception
             If Not _Trans Is Nothing Then
-                _Trans.Rollback()
+                Try
+                    _Trans.Rollback()
+                Catch ex2 As Exception
+                End Try
                 _Trans.Dispose()
                 _Trans = Nothing
             End If
@@ -324,7 +331,10 @@ Public Class NSql
 
         Catch ex As Exception
             If Not _Trans Is Nothing Then
-                _Trans.Rollback()
+                Try
+                    _Trans.Rollback()
+                Catch ex2 As Exception
+                End Try
                 _Trans.Dispose()
                 _Trans = Nothing
             End If
@@ -907,7 +917,7 @@ Public Class NSql
                 Dim p As SqlClient.SqlParameter
                 For Each p In _Cmd.Parameters
                     s = s & vbNewLine
-                    s = s & p.ParameterName & "=" & p.Value.ToString
+                    s = s & p.ParameterName & "=" & Convert.ToString(p.Value)
                 Next
             End If
             ' This runs on the same connection and, when one is open, the same transaction, so the

@@ -98,6 +98,13 @@ Public Class SqlTests
         Assert.Equal(0, Count(sql))
         Assert.False(sql.CommitTrans())
         Assert.False(String.IsNullOrEmpty(sql.ErrString))
+        ' サーバーが先にロールバックした失敗でも、トランザクションは外れて次を始められる
+        Assert.True(sql.Query("CREATE UNIQUE INDEX U ON T (ID)"))
+        Assert.True(sql.BeginTrans())
+        Assert.True(Insert(sql, 1, "A", Today))
+        Assert.False(sql.Query("INSERT OR ROLLBACK INTO T (ID) VALUES (1)"))
+        Assert.Null(sql.Trans)
+        Assert.True(sql.BeginTrans())
     End Sub
 
     <Fact>
@@ -172,11 +179,12 @@ Public Class SqlTests
         Dim upd As New SqlBuilder(sql) With {.TableName = "T"}
         upd.AddItem("N", 8, SqlDbType.Int)
         upd.AddItem("D", #12/24/2026#, SqlDbType.DateTime)
+        upd.AddItem("NAME", "C", SqlDbType.NVarChar, 20)
         upd.AddWhereItem("ID", 1, SqlDbType.Int)
         upd.AddWhereItem("NAME", "B", SqlDbType.VarChar)
         Assert.True(upd.RunUpdate())
         Dim dt = sql.GetDataTable("SELECT NAME, N, D FROM T ORDER BY NAME")
-        Assert.Equal({"A 2 2026-12-01", "B 8 2026-12-24"},
+        Assert.Equal({"A 2 2026-12-01", "C 8 2026-12-24"},
                      dt.Rows.Cast(Of DataRow).Select(Function(r) String.Format("{0} {1} {2:yyyy-MM-dd}", r("NAME"), r("N"), CDate(r("D")))))
     End Sub
 
