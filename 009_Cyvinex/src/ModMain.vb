@@ -18,10 +18,10 @@ Module ModMain
         Dim Str As String
 
         ArgStr = ""
-        ' Each argument is followed by one space, so the command line ends with a trailing space.
-        ' Arguments are joined without quotes.
+        ' Each argument is quoted, so one holding a space stays one argument, and followed by one
+        ' space, so the command line ends with a trailing space.
         For Each Str In Ca
-            ArgStr = ArgStr & Str & " "
+            ArgStr = ArgStr & """" & Str & """ "
         Next
 
         ' Wait is False, so this returns at once and the helper exits while Kanjya2.exe keeps
@@ -75,8 +75,9 @@ Module ModMain
             Dim KanjyaCode As Integer
             Dim Sql As String
             Dim WkStr As String
-            ' The card number is the lookup key. A result of 0 is treated as no existing patient.
-            KanjyaCode = Cn.GetDataInteger("SELECT KANJYA_CODE FROM KANJYA WHERE KARUTE_NO = '" & EscapeSql(Dini.GetIniString("DATA", "KARUTE", "")) & "'")
+            ' The card number, trimmed as the UPDATE below stores it, is the lookup key. A result of 0
+            ' is treated as no existing patient.
+            KanjyaCode = Cn.GetDataInteger("SELECT KANJYA_CODE FROM KANJYA WHERE KARUTE_NO = '" & EscapeSql(Trim(Dini.GetIniString("DATA", "KARUTE", ""))) & "'")
 
             If KanjyaCode = 0 Then
                 ' A new patient gets the highest code plus one. A row holding only that code is
@@ -114,11 +115,13 @@ Module ModMain
 
                 WkStr = Dini.GetIniString("DATA", "YUBIN_BANGO", "")
 
-                ' LenMbcs counts Shift-JIS bytes, so full-width digits count two each and match no
-                ' case. Such values, and anything over 7 bytes, pass unchanged to CheckYubin. For
-                ' example, "1234567" becomes "123-4567", "12345" becomes "123-0000", and "12"
-                ' becomes "", which CheckYubin returns as "".
+                ' LenMbcs counts Shift-JIS bytes, so a value holding full-width characters matches
+                ' the first case only. Such values, and anything over 7 bytes, pass unchanged to
+                ' CheckYubin. For example, "1234567" becomes "123-4567", "12345" becomes "123-0000",
+                ' and "12" becomes "", which CheckYubin returns as "".
                 Select Case LenMbcs(WkStr)
+
+                    Case Is <> Len(WkStr)
 
                     Case 7
                         WkStr = Mid(WkStr, 1, 3) & "-" & Mid(WkStr, 4, 4)
