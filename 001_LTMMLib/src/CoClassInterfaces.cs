@@ -1,10 +1,9 @@
 namespace LTMMLib
 {
-    // Types the other files name but do not declare. A coclass interface takes the Guid of its
-    // default interface where a file gives it. Where no file gives a GUID, the type is declared
-    // without ComImport, so it carries no GUID at all.
+    // A coclass interface takes the Guid of its default interface. A type whose GUID is not known
+    // is declared without ComImport, so it carries no GUID at all.
 
-    #region Interfaces without a GUID in any file
+    #region Interfaces without a known GUID
 
     public interface IltmmConvert1
     {
@@ -15,7 +14,7 @@ namespace LTMMLib
     }
 
     /// <summary>
-    /// The two members every class that lists this interface declares.
+    /// Gets and sets the COM object that a coclass wraps.
     /// </summary>
     public interface IltmmObjectWrapper
     {
@@ -55,7 +54,7 @@ namespace LTMMLib
 
     #endregion
 
-    #region Coclass interfaces whose default interface has no GUID in any file
+    #region Coclass interfaces whose default interface has no known GUID
 
     /// <summary>
     /// Exposed by ltmmRendererClass. Without a GUID it is not ComImport, and CoClass would have no

@@ -6,11 +6,11 @@ using System.Runtime.InteropServices;
 
 
 /// <summary>
-/// Dual, dispatchable COM interface (TypeLibType 0x1040 = FDispatchable 0x1000 | FDual 0x40).
+/// Dual, dispatchable COM interface.
 /// Interop does not merge base interface members into this vtable, so every inherited method is
 /// declared again here.
 /// </summary>
-[ComImport, Guid("00150B6B-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType((short) 0x1040)]
+[ComImport, Guid("00150B6B-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 public interface IltmmConvert5 : IltmmConvert4
 {
     /// <summary>

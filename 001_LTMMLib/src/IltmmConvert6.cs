@@ -9,7 +9,7 @@ using System.Runtime.InteropServices;
 /// Each interface version has its own GUID, so casting a component object succeeds only if that
 /// component implements this version.
 /// </summary>
-[ComImport, Guid("00150B85-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType((short) 0x1040)]
+[ComImport, Guid("00150B85-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 public interface IltmmConvert6 : IltmmConvert5
 {
     /// <summary>

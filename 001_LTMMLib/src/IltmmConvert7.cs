@@ -8,7 +8,7 @@ using System.Runtime.InteropServices;
 /// <summary>
 /// This version declares the same members as IltmmConvert6, under a new GUID.
 /// </summary>
-[ComImport, Guid("00150B8F-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType((short) 0x1040)]
+[ComImport, Guid("00150B8F-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 public interface IltmmConvert7 : IltmmConvert6
 {
     /// <summary>

@@ -9,7 +9,7 @@ using System.Runtime.InteropServices;
 /// This version extends IltmmConvert7 with size and bit-rate estimates, appended after the
 /// inherited slots.
 /// </summary>
-[ComImport, Guid("00150B97-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType((short) 0x1040)]
+[ComImport, Guid("00150B97-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 public interface IltmmConvert8 : IltmmConvert7
 {
     /// <summary>

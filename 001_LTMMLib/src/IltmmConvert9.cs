@@ -8,7 +8,7 @@ using System.Runtime.InteropServices;
 /// <summary>
 /// This version adds pause and resume support on top of IltmmConvert8's estimates.
 /// </summary>
-[ComImport, Guid("00150B9D-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType((short) 0x1040)]
+[ComImport, Guid("00150B9D-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 public interface IltmmConvert9 : IltmmConvert8
 {
     /// <summary>

@@ -1,5 +1,3 @@
-#pragma warning disable CS1591
-
 namespace LTMMLib
 {
     /// <summary>
@@ -148,8 +146,8 @@ namespace LTMMLib
     }
 
     /// <summary>
-    /// Standalone oldest level with only the six basic members. It does not derive from, and is not
-    /// a base of, the other interfaces shown, so code holding it can call only these methods.
+    /// Oldest level, with only the six basic members. It derives from no other interface and is the
+    /// base of IltmmConvertCtrl2, so code holding it can call only these methods.
     /// </summary>
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("00150B13-B1BA-11CE-ABC6-F5B2E79D9E3F")]

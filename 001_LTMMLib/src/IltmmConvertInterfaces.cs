@@ -8,7 +8,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150B9F-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert10 : IltmmConvert9
     {
         /// <summary>
@@ -161,7 +161,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150BA3-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert11 : IltmmConvert10
     {
         /// <summary>
@@ -277,7 +277,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150BAF-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert12 : IltmmConvert11
     {
         /// <summary>
@@ -388,7 +388,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150B33-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert2 : IltmmConvert1
     {
         /// <summary>
@@ -439,7 +439,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150B3F-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert3 : IltmmConvert2
     {
         /// <summary>
@@ -488,7 +488,7 @@ namespace LTMMLib
     /// </summary>
     [ComImport()]
     [Guid("00150B4D-B1BA-11CE-ABC6-F5B2E79D9E3F")]
-    [TypeLibType(4160)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IltmmConvert4 : IltmmConvert3
     {
         /// <summary>

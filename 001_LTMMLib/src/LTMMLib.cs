@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using System.Security;
  
 namespace LTMMLib
 {
@@ -176,7 +175,7 @@ public interface IltmmTargetDevices
 [Guid("00150B9B-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
 public interface IltmmTargetFormat : IltmmTargetFormat2
 {
-	#region ltmmTargetFormat2 methods
+	#region IltmmTargetFormat2 methods
 
 	/// <summary>
 	/// The redeclaration keeps DispId 11 so it resolves to the same server method as
@@ -185,7 +184,7 @@ public interface IltmmTargetFormat : IltmmTargetFormat2
 	[DispId(11)]
 	new int IsValidCompressor([In, MarshalAs(UnmanagedType.BStr)] string Name);
 
-	#endregion ltmmTargetFormat2 methods
+	#endregion IltmmTargetFormat2 methods
 
 	[DispId(15)]
 	[return: MarshalAs(UnmanagedType.IUnknown)]
@@ -205,12 +204,12 @@ public interface IltmmTargetFormat : IltmmTargetFormat2
 [Guid("00150B93-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
 public interface IltmmTargetFormat2 : IltmmTargetFormat1
 {
-	#region ltmmTargetFormat2 methods
+	#region IltmmTargetFormat2 methods
 
 	[DispId(11)]
 	int IsValidCompressor([In, MarshalAs(UnmanagedType.BStr)] string Name);
 
-	#endregion ltmmTargetFormat2 methods
+	#endregion IltmmTargetFormat2 methods
 }
 
 /// <summary>
@@ -221,7 +220,7 @@ public interface IltmmTargetFormat2 : IltmmTargetFormat1
 [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport, Guid("00150B9C-B1BA-11CE-ABC6-F5B2E79D9E3F")]
 public interface IltmmTargetFormats : IltmmTargetFormats2
 {
-	#region ltmmTargetFormats1 methods
+	#region IltmmTargetFormats1 methods
 
 	[DispId(2)]
 	new ltmmTargetFormat Item([In] int Index);
@@ -237,7 +236,7 @@ public interface IltmmTargetFormats : IltmmTargetFormats2
 	[DispId(8)]
 	new void RemoveAll();
 
-	#endregion ltmmTargetFormats1 methods
+	#endregion IltmmTargetFormats1 methods
 }
 
 [Guid("00150B44-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
@@ -265,7 +264,7 @@ public interface IltmmTargetFormats1
 [Guid("00150B94-B1BA-11CE-ABC6-F5B2E79D9E3F"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
 public interface IltmmTargetFormats2 : IltmmTargetFormats1
 {
-	#region ltmmTargetFormats1 methods
+	#region IltmmTargetFormats1 methods
 
 	[DispId(2)]
 	new ltmmTargetFormat Item([In] int Index);
@@ -281,7 +280,7 @@ public interface IltmmTargetFormats2 : IltmmTargetFormats1
 	[DispId(8)]
 	new void RemoveAll();
 
-	#endregion ltmmTargetFormats1 methods
+	#endregion IltmmTargetFormats1 methods
 }
 
 [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport, Guid("00150B3E-B1BA-11CE-ABC6-F5B2E79D9E3F")]

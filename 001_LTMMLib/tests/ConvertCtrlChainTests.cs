@@ -18,7 +18,7 @@ namespace LTMMLib.Tests
         }
 
         /// <summary>
-        /// A ComImport level carries the Guid its file gives; level 9, whose GUID no file gives, is
+        /// A ComImport level carries its Guid; level 9, whose GUID is not known, is
         /// neither ComImport nor given a GUID.
         /// </summary>
         [Theory]
