@@ -596,7 +596,6 @@ Module ModMain
 
         GetMaxP = ""
         For ii As Integer = 1 To 99 Step 2
-            b = 0
             b = CInt(Mid(D1, ii, 2))
             If b < CInt(Mid(D2, ii, 2)) Then
                 b = CInt(Mid(D2, ii, 2))
@@ -625,7 +624,6 @@ Module ModMain
 
         GetDualP = ""
         For ii As Integer = 1 To 99 Step 2
-            b = 0
             b = CInt(Mid(D1, ii, 2))
             If b < CInt(Mid(D2, ii, 2)) Then
                 b = CInt(Mid(D2, ii, 2))
@@ -639,11 +637,8 @@ Module ModMain
     ''' CInt throw.
     ''' </summary>
     Private Function GetMaxS(ByVal D1 As String, ByVal D2 As String, ByVal D3 As String, ByVal D4 As String, ByVal D5 As String, ByVal D6 As String) As String
-        Dim b As Integer
-
         GetMaxS = ""
         For ii As Integer = 1 To 50
-            b = 0
             If CInt(Mid(D1, ii, 1)) = "1" Or CInt(Mid(D2, ii, 1)) = "1" Or CInt(Mid(D3, ii, 1)) = "1" Or CInt(Mid(D4, ii, 1)) = "1" Or CInt(Mid(D5, ii, 1)) = "1" Or CInt(Mid(D6, ii, 1)) = "1" Then
                 GetMaxS = GetMaxS & "1"
             Else
@@ -655,11 +650,8 @@ Module ModMain
     ''' Two-column OR with the same 50-digit requirement. Example: "10" and "01" give "11".
     ''' </summary>
     Private Function GetDualS(ByVal D1 As String, ByVal D2 As String) As String
-        Dim b As Integer
-
         GetDualS = ""
         For ii As Integer = 1 To 50
-            b = 0
             If CInt(Mid(D1, ii, 1)) = "1" Or CInt(Mid(D2, ii, 1)) = "1" Then
                 GetDualS = GetDualS & "1"
             Else
@@ -671,11 +663,8 @@ Module ModMain
     ''' Same rule as GetMaxS, applied to the HAINO columns.
     ''' </summary>
     Private Function GetMaxH(ByVal D1 As String, ByVal D2 As String, ByVal D3 As String, ByVal D4 As String, ByVal D5 As String, ByVal D6 As String) As String
-        Dim b As Integer
-
         GetMaxH = ""
         For ii As Integer = 1 To 50
-            b = 0
             If CInt(Mid(D1, ii, 1)) = "1" Or CInt(Mid(D2, ii, 1)) = "1" Or CInt(Mid(D3, ii, 1)) = "1" Or CInt(Mid(D4, ii, 1)) = "1" Or CInt(Mid(D5, ii, 1)) = "1" Or CInt(Mid(D6, ii, 1)) = "1" Then
                 GetMaxH = GetMaxH & "1"
             Else
@@ -687,11 +676,8 @@ Module ModMain
     ''' Same rule as GetDualS, applied to the HAINO columns.
     ''' </summary>
     Private Function GetDualH(ByVal D1 As String, ByVal D2 As String) As String
-        Dim b As Integer
-
         GetDualH = ""
         For ii As Integer = 1 To 50
-            b = 0
             If CInt(Mid(D1, ii, 1)) = "1" Or CInt(Mid(D2, ii, 1)) = "1" Then
                 GetDualH = GetDualH & "1"
             Else
