@@ -55,8 +55,7 @@ Public Class NSys
         ' Any failure, such as a source name that cannot be registered or too few rights to
         ' write the log, is reported as False rather than thrown.
         Try
-            Dim t As EventLogEntryType = EventLogEntryType.Information
-            EventLog.WriteEntry(Svce, Msg, t)
+            EventLog.WriteEntry(Svce, Msg, EventLogEntryType.Information)
             Return True
         Catch ex As Exception
             Return False

@@ -4,13 +4,9 @@ Public Class NEvent
 
     Public Shared Function SetEventLog(ByVal Svce As String, ByVal Msg As String) As Boolean
 
-        Dim e As System.Diagnostics.EventLogEntryType
-
         Try
 
-            e = EventLogEntryType.Information
-
-            System.Diagnostics.EventLog.WriteEntry(Svce, Msg, e)
+            System.Diagnostics.EventLog.WriteEntry(Svce, Msg, EventLogEntryType.Information)
 
             Return True
 
