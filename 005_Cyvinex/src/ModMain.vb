@@ -103,15 +103,15 @@ Module ModMain
         RegList(81) = "Text70.ocx"
         RegList(82) = "Time70.ocx" 'リック
 
-        For i As Long = 0 To RegList.Length - 1
-            If RegList(CInt(i)) <> "" Then
+        For i As Integer = 0 To RegList.Length - 1
+            If RegList(i) <> "" Then
                 ' Only files already in the System folder are registered. Files that are absent
                 ' are skipped without a message.
-                If NFil.FileExt(NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), RegList(CInt(i)))) = True Then
-                    Console.WriteLine(RegList(CInt(i)) & "を登録します")
+                If NFil.FileExt(NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), RegList(i))) = True Then
+                    Console.WriteLine(RegList(i) & "を登録します")
                     ' Process.Start does not wait, so several regsvr32 runs may overlap and finish
                     ' after Main has moved on. /s suppresses their result dialogs.
-                    Process.Start(NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), "Regsvr32.exe"), "/s """ & NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), RegList(CInt(i))) & """")
+                    Process.Start(NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), "Regsvr32.exe"), "/s """ & NFil.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.System), RegList(i)) & """")
                 End If
             End If
         Next i
@@ -159,26 +159,26 @@ Module ModMain
         ''Ngenをサポートしている場合
         If NFil.FileExt(ngenEXE) = True Then
             '達人EXEを登録
-            For i As Long = 0 To InsEXE.Length - 1
+            For i As Integer = 0 To InsEXE.Length - 1
                 ' Errors are caught per file and printed, so the remaining EXEs are still
                 ' processed.
                 Try
-                    Console.WriteLine(InsEXE(CInt(i)) & "を登録します")
+                    Console.WriteLine(InsEXE(i) & "を登録します")
                     ' Waits up to 60000 ms (60 s) for each EXE before going on.
-                    Shell(ngenEXE & " install """ & NFil.GetFullPath(strInstallFolder, InsEXE(CInt(i))) & """",
+                    Shell(ngenEXE & " install """ & NFil.GetFullPath(strInstallFolder, InsEXE(i)) & """",
                         AppWinStyle.Hide, True, 60000)
                 Catch ex As Exception
-                    Console.WriteLine("エラーが発生し" & InsEXE(CInt(i)) & "を登録できませんでした")
+                    Console.WriteLine("エラーが発生し" & InsEXE(i) & "を登録できませんでした")
                 End Try
             Next i
             '共通EXEを登録
-            For i As Long = 0 To ComIns.Length - 1
+            For i As Integer = 0 To ComIns.Length - 1
                 Try
-                    Console.WriteLine(ComIns(CInt(i)) & "を登録します")
-                    Shell(ngenEXE & " install """ & NFil.GetFullPath(CommonFolder, ComIns(CInt(i))) & """",
+                    Console.WriteLine(ComIns(i) & "を登録します")
+                    Shell(ngenEXE & " install """ & NFil.GetFullPath(CommonFolder, ComIns(i)) & """",
                         AppWinStyle.Hide, True, 60000)
                 Catch ex As Exception
-                    Console.WriteLine("エラーが発生し" & ComIns(CInt(i)) & "を登録できませんでした")
+                    Console.WriteLine("エラーが発生し" & ComIns(i) & "を登録できませんでした")
                 End Try
             Next i
         End If
