@@ -104,14 +104,14 @@ Module ModMain
             Console.WriteLine("*********************************************************")
 
             '再登録部分
-            Dim Para As String
+            Dim User As String
             Dim Pasw As String
             Dim ForP As Process
 
             ' Any failure during registration is swallowed, so the completion screen still
             ' appears.
             Try
-                Para = ""
+                User = ""
                 Pasw = ""
                 ' Index 0 is the executable path, so a length of 1 means no arguments. Regedll.exe
                 ' then runs under the current account, and Shell waits for it to exit.
@@ -123,7 +123,7 @@ Module ModMain
                 ' Only exactly four arguments are used, and only indexes 2 and 4 are read. Any
                 ' other count skips registration.
                 If System.Environment.GetCommandLineArgs.Length = 5 Then
-                    Para = System.Environment.GetCommandLineArgs(2)
+                    User = System.Environment.GetCommandLineArgs(2)
                     Pasw = System.Environment.GetCommandLineArgs(4)
                     Dim s As SecureString = New SecureString
                     ' An empty password skips registration entirely.
@@ -133,8 +133,8 @@ Module ModMain
                             s.AppendChar(Mid(Pasw, i, 1))
                         Next
                         ' This overload takes its arguments as file name, user name, password and
-                        ' domain. So Para is the user name, and the machine name is the domain.
-                        ForP = Process.Start(NFil.GetFullPath(NTPath.GetCommonFolder, "Regedll.exe"), Para, s, My.Computer.Name)
+                        ' domain; the machine name is the domain.
+                        ForP = Process.Start(NFil.GetFullPath(NTPath.GetCommonFolder, "Regedll.exe"), User, s, My.Computer.Name)
                         ' Waits at most 60000 ms (60 s), then carries on whether or not Regedll
                         ' has finished.
                         ForP.WaitForExit(60000)
