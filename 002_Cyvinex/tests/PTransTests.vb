@@ -5,12 +5,12 @@ Public Class PTransTests
     Private Shared ReadOnly Day As New Date(2026, 12, 1)
 
     ' A pocket depth column: n at the first point, then zeros (100 digits).
-    Private Shared Function P(ByVal n As Integer) As String
+    Private Shared Function DepthColumn(ByVal n As Integer) As String
         Return n.ToString("00") & New String("0"c, 98)
     End Function
 
     ' A bleeding or pus column: 50 flags with 1 at each of Pos.
-    Private Shared Function F(ByVal ParamArray Pos() As Integer) As String
+    Private Shared Function FlagColumn(ByVal ParamArray Pos() As Integer) As String
         Dim c() As Char = New String("0"c, 50).ToCharArray()
         For Each i As Integer In Pos
             c(i - 1) = "1"c
@@ -19,12 +19,12 @@ Public Class PTransTests
     End Function
 
     ' Expected value: Pn is POCKETn, S1+4 is SYUKETSU1 OR SYUKETSU4, H3 is HAINO3, else as given.
-    Private Shared Function V(ByVal Spec As String) As String
+    Private Shared Function ExpectedValue(ByVal Spec As String) As String
         Dim n() As Integer = Array.ConvertAll(Spec.Substring(1).Split("+"c), Function(s) CInt(s))
         Select Case Spec(0)
-            Case "P"c : Return P(n(0))
-            Case "S"c : Return F(n)
-            Case Else : Return F(Array.ConvertAll(n, Function(i) i + 10))
+            Case "P"c : Return DepthColumn(n(0))
+            Case "S"c : Return FlagColumn(n)
+            Case Else : Return FlagColumn(Array.ConvertAll(n, Function(i) i + 10))
         End Select
     End Function
 
@@ -48,7 +48,7 @@ Public Class PTransTests
         Dim Vals As New List(Of Object) From {7, Day, 0, PMode, BMode, "2", 3}
         For n As Integer = 1 To 6
             Cols.AddRange({"POCKET" & n, "SYUKETSU" & n, "HAINO" & n})
-            Vals.AddRange({P(n), F(n), F(n + 10)})
+            Vals.AddRange({DepthColumn(n), FlagColumn(n), FlagColumn(n + 10)})
         Next
         Dim Sql As String = "INSERT INTO POCKET(" & String.Join(", ", Cols) & ") VALUES(" & String.Join(", ", Cols.Select(Function(c, i) "@p" & i)) & ")"
         Exec(pp, Sql, Vals.ToArray())
@@ -84,7 +84,7 @@ Public Class PTransTests
         Assert.Equal("2", Kit.Ini(Ini, "POCKET", "4D"))
         Assert.Equal("2", Kit.Ini(Ini, "POCKET", "6D"))
         For Each Item As String In Pocket.Split(" "c)
-            Assert.Equal(Item & " " & V(Item.Split("="c)(1)), Item & " " & Kit.Ini(Ini, "POCKET", Item.Split("="c)(0)))
+            Assert.Equal(Item & " " & ExpectedValue(Item.Split("="c)(1)), Item & " " & Kit.Ini(Ini, "POCKET", Item.Split("="c)(0)))
         Next
     End Sub
 
